@@ -5,8 +5,8 @@ Imports DRARALIOSecure
 Imports TORTERIO
 
 
-<PlugInInfo(ProvidedName, True, ProvidedName, False, "", True)>
-<SecurityInfo({ProvidedName})>
+<PlugInInfo(MarkupMain.ProvidedName, True, MarkupMain.ProvidedName, False, "", True)>
+<SecurityInfo({MarkupMain.ProvidedName})>
 Public Class MarkupMain
   Inherits AbstractPlugInUC
 

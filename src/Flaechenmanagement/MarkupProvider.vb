@@ -1,5 +1,5 @@
-Imports ISH.PlugInLib
-Imports ISH.XMLStructure
+Imports TORTERIO.PlugInLib
+Imports TORTERIO.XMLStructure
 Imports log4net
 
 Namespace Flaechenmanagement
@@ -10,7 +10,7 @@ Namespace Flaechenmanagement
 Public Class MarkupProvider
     Implements IElementsDataProvider
     Private m_PManager As PlugInManager
-    Private m_ds As ISHDataSource
+    Private m_ds As TORTERIO.TORTERIODataSource
 
     ''' <summary>
     ''' loggt alle Ausgaben über Log4Net, für jede Konfiguration muss ein passender logger angelegt werden, dessen Ausgabeverhalten dann in der config.xml konfiguriert wird
@@ -28,7 +28,7 @@ Public Class MarkupProvider
     ''' <summary>
     ''' Initialisierung des Providers Flächenmanagement
     ''' </summary>
-    Sub New(ByVal PManager As PlugInManager, ByVal ds As ISHDataSource)
+    Sub New(ByVal PManager As PlugInManager, ByVal ds As TORTERIO.TORTERIODataSource)
 
         m_PManager = PManager
         m_ds = ds
@@ -96,17 +96,17 @@ Public Class MarkupProvider
     End Sub
 
 
-    Public Function PublishAll(ByVal Doc As ISH.XMLStructure.XMLDocument.XMLDoc) As Integer
+    Public Function PublishAll(ByVal Doc As TORTERIO.XMLStructure.XMLDocument.XMLDoc) As Integer
     End Function
 
-    Public Function PublishData(ByVal Doc As ISH.XMLStructure.XMLDocument.XMLDoc) As Integer Implements ISH.XMLStructure.IElementsDataProvider.PublishData
+    Public Function PublishData(ByVal Doc As TORTERIO.XMLStructure.XMLDocument.XMLDoc) As Integer Implements TORTERIO.XMLStructure.IElementsDataProvider.PublishData
     End Function
 
     ''' <summary>
     ''' Übergabe: Liste enthält Dataobjekte [Dictionary(Of String, Dictionary(Of String, String))]
     ''' Ersteller: Dictionary (RKV_ID , Dictionary (propname, propwert))
     ''' </summary>
-    Public Function PublishData(ByVal data As IList) As Integer Implements ISH.XMLStructure.IElementsDataProvider.PublishData
+    Public Function PublishData(ByVal data As IList) As Integer Implements TORTERIO.XMLStructure.IElementsDataProvider.PublishData
         Dim RKV_ID As String
 
         ' Each list item must be a DataRow with an "RKV_ID" column, or the cast or lookup throws.
@@ -118,7 +118,7 @@ Public Class MarkupProvider
             RKV_ID = dtRow.Item("RKV_ID")
 
             ' A new dictionary per row keeps one record's values apart from the next.
-            Dim p As New Dictionary(Of String, ISH.PropertyValue)
+            Dim p As New Dictionary(Of String, TORTERIO.PropertyValue)
             m_PManager.PublishInformation("GarlaRen.DRARALIODataCollector", "FLMan", RKV_ID, p)
         Next
         ' Colouring is requested once, after every row has gone to the collector, not once per
@@ -127,31 +127,31 @@ Public Class MarkupProvider
 
     End Function
 
-    Public Function QueryData(ByVal Doc As ISH.XMLStructure.XMLDocument.XMLDoc) As Object Implements ISH.XMLStructure.IElementsDataProvider.QueryData
+    Public Function QueryData(ByVal Doc As TORTERIO.XMLStructure.XMLDocument.XMLDoc) As Object Implements TORTERIO.XMLStructure.IElementsDataProvider.QueryData
         Throw New NotImplementedException
     End Function
 
 #Region "Eigenschaften Publisher"
 
-    Public ReadOnly Property SupportsPublishDataByData() As Boolean Implements ISH.XMLStructure.IElementsDataProvider.SupportsPublishDataByData
+    Public ReadOnly Property SupportsPublishDataByData() As Boolean Implements TORTERIO.XMLStructure.IElementsDataProvider.SupportsPublishDataByData
         Get
             Return False
         End Get
     End Property
 
-    Public ReadOnly Property SupportsPublishDataByDoc() As Boolean Implements ISH.XMLStructure.IElementsDataProvider.SupportsPublishDataByDoc
+    Public ReadOnly Property SupportsPublishDataByDoc() As Boolean Implements TORTERIO.XMLStructure.IElementsDataProvider.SupportsPublishDataByDoc
         Get
             Return True
         End Get
     End Property
 
-    Public ReadOnly Property SupportsPulishAll() As Boolean Implements ISH.XMLStructure.IElementsDataProvider.SupportsPulishAll
+    Public ReadOnly Property SupportsPulishAll() As Boolean Implements TORTERIO.XMLStructure.IElementsDataProvider.SupportsPulishAll
         Get
             Return True
         End Get
     End Property
 
-    Public ReadOnly Property SupportsQuery() As Boolean Implements ISH.XMLStructure.IElementsDataProvider.SupportsQuery
+    Public ReadOnly Property SupportsQuery() As Boolean Implements TORTERIO.XMLStructure.IElementsDataProvider.SupportsQuery
         Get
             Return False
         End Get
