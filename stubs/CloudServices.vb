@@ -52,8 +52,8 @@ Namespace CloudServices
     ''' </summary>
     Public Shared Function GetSaveDialog(ByVal Service As CloudServices, ByVal UserName As String, ByVal Password As String, ByVal Owner As IWin32Window, ByVal Name As String, ByVal Description As String, ByVal Caption As String) As String()
       If Not Service.Login(UserName, Password, "") Then Return Nothing
-      Using f As New Form With {.Text = Caption & ": " & Name, .FormBorderStyle = FormBorderStyle.FixedDialog, .AutoSize = True}
-        Dim pan As New FlowLayoutPanel With {.FlowDirection = FlowDirection.TopDown, .AutoSize = True, .Padding = New Padding(8)}
+      Using f As New Form With {.Text = Caption & ": " & Name, .FormBorderStyle = FormBorderStyle.FixedDialog, .ClientSize = New Size(280, 220), .StartPosition = FormStartPosition.CenterParent}
+        Dim pan As New FlowLayoutPanel With {.FlowDirection = FlowDirection.TopDown, .Dock = DockStyle.Fill, .Padding = New Padding(8)}
         Dim fields = {"Typ", "HID", "Dokument-ID"}.Select(Function(t) New TextBox With {.Name = t, .Width = 250}).ToArray
         For Each txt In fields
           pan.Controls.Add(New Label With {.Text = txt.Name, .AutoSize = True})

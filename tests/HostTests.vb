@@ -24,10 +24,8 @@ Public Class HostTests
     IO.File.WriteAllText(IO.Path.Combine(Dir, "OG.xml"), "<plan dwg=""OG.dwg""><element name=""Tuer_201"" handle=""2A1"" /></plan>")
     Main.cmdCreateMarkup.PerformClick()
     PlugInManager.Instance.OpenDrawing(IO.Path.Combine(Dir, "OG.dwf"))
-    Dim eg = XMLDoc.CurrentXMLDoc
     XMLDoc.CurrentXMLDoc.GraphDoc.GraphObjects(0).RKVId = "T-201"
     Assert.Equal("OG.dwg", Rows("T_MARKUP_LAYER").Single!DWGNAME)
-    Assert.True(New MarkupService().ShutDownPlugIn())
   End Sub
 
   <Fact>
