@@ -183,7 +183,7 @@ Public Class MarkupMain
           MsgBox("Der Plan kann nicht gefunden werden!", MsgBoxStyle.Exclamation, "Plan öffnen...")
         End If
       Catch ex As Exception
-
+        LogHandler.ShowError(GetType(MarkupMain), "Fehler beim Öffnen des Plans." & vbCrLf & ex.Message, ex)
       End Try
     End If
   End Sub
@@ -237,7 +237,7 @@ Public Class MarkupMain
           Case mnuMarkReactivate.Name
             ' Any active markup blocks reopening, even one other than the clicked header.
             If Markup.Core.Markup.Instance.MarkupActive = True Then
-              MsgBox("Bitte beenden Sie zuerst den aktiven Markupvorgang.", MsgBoxStyle.Information, MsgBoxStyle.OkOnly)
+              MsgBox("Bitte beenden Sie zuerst den aktiven Markupvorgang.", MsgBoxStyle.Information Or MsgBoxStyle.OkOnly)
             Else
               txtDescription.Text = mnuHdr.Description
               cmdCreateMarkup.Text = "Markup abschließen"
@@ -278,7 +278,7 @@ Public Class MarkupMain
     ' Reached only when the clicked header is the active markup, because every other header
     ' returns above.
     If markAct IsNot Nothing AndAlso markAct.MarkupActive AndAlso markAct.MarkupGUID = mnuHdr.Uid Then
-      MsgBox("Bitte beenden Sie zuerst den aktiven Markupvorgang.", MsgBoxStyle.Information, MsgBoxStyle.OkOnly)
+      MsgBox("Bitte beenden Sie zuerst den aktiven Markupvorgang.", MsgBoxStyle.Information Or MsgBoxStyle.OkOnly)
     End If
   End Sub
 
@@ -292,9 +292,9 @@ Public Class MarkupMain
         ' tested, and the climb stops at the topmost node.
         Do
           pnode = pnode.Parent
-        Loop While Not (TypeOf (pnode) Is MarkupHeaderNode Or pnode.Parent Is Nothing)
+        Loop While pnode IsNot Nothing AndAlso Not (TypeOf (pnode) Is MarkupHeaderNode OrElse pnode.Parent Is Nothing)
         ' Delete is shown only for elements of the markup currently being edited.
-        If pnode IsNot Nothing AndAlso Markup.Core.Markup.Instance.MarkupActive AndAlso Markup.Core.Markup.Instance.MarkupGUID = CType(pnode, MarkupHeaderNode).Uid Then
+        If TypeOf (pnode) Is MarkupHeaderNode AndAlso Markup.Core.Markup.Instance.MarkupActive AndAlso Markup.Core.Markup.Instance.MarkupGUID = CType(pnode, MarkupHeaderNode).Uid Then
           bFound = True
         End If
 
@@ -416,7 +416,7 @@ Public Class MarkupMain
 
         Dim data() As Byte = memS.ToArray
 
-        Return UploadToCloud(data, mnuHdr.Uid.ToString, mnuHdr.Description, "Markup_" & mnuHdr.CHDat.ToString("yyyyMMddhhmm"))
+        Return UploadToCloud(data, mnuHdr.Uid.ToString, mnuHdr.Description, "Markup_" & mnuHdr.CHDat.ToString("yyyyMMddHHmm"))
 
       End If
     Catch ex As Exception

@@ -36,8 +36,9 @@ Public Class MarkupPaletts
 
     Private ReadOnly Property CurrentSelectedSymbol As Markup.Core.PaletteItem
         Get
-            ' Assumes a tab is selected and that its first control is the ucPalette added in
-            ' LoadPaletts.
+            ' Nothing when no palette tab exists; otherwise the tab's first control is the ucPalette
+            ' added in LoadPaletts.
+            If tabPalets.SelectedTab Is Nothing Then Return Nothing
             Return DirectCast(tabPalets.SelectedTab.Controls(0), ucPalette).SelectedSymbol
         End Get
     End Property
@@ -76,6 +77,9 @@ Public Class MarkupPaletts
         Try
             ' Both are cleared together so a reload rebuilds every tab and m_Tabs stays in step
             ' with the tab pages.
+            For Each page As TabPage In tabPalets.TabPages.Cast(Of TabPage).ToList
+                page.Dispose()
+            Next
             tabPalets.TabPages.Clear()
             m_Tabs.Clear()
 

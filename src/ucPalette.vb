@@ -49,12 +49,13 @@ Public Partial Class ucPalette
 
     Private Sub LoadPaletteItems()
 
+        m_SymbolTable.Rows.Clear()
         For Each item As Markup.Core.PaletteItem In Markup.Core.Markup.Instance.Paletts.PalettsItems(m_PaletteName)
             m_SymbolTable.Rows.Add(New Object() {item.Thumbnail, item.Item.BlockName, item})
         Next
     End Sub
 
-    Private Sub lstItems_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub lstItems_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgSymbols.SelectionChanged
         RaiseEvent SelectedSymbolChanged(Me, EventArgs.Empty)
     End Sub
 End Class

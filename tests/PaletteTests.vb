@@ -25,9 +25,11 @@ Public Class PaletteTests
     Dim palette = CType(Palettes.tabPalets.SelectedTab.Controls(0), ucPalette)
     Assert.Equal({"Stuhl", "Tisch"}, Symbols.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(1).Value))
     Assert.IsAssignableFrom(Of Image)(Symbols.Rows(0).Cells(0).Value)
-    palette.dgFilter.Text = "Ti"
+    palette.PaletteName = "Tueren"
+    Assert.Equal({"Drehtuer", "Schiebetuer"}, Symbols.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(1).Value))
+    palette.dgFilter.Text = "Sch"
     WaitFor(Function() Symbols.Rows.Count = 1)
-    Assert.Equal("Tisch", Symbols.Rows(0).Cells(1).Value)
+    Assert.Equal("Schiebetuer", Symbols.Rows(0).Cells(1).Value)
   End Sub
 
   <Fact>
@@ -35,7 +37,10 @@ Public Class PaletteTests
     Assert.Equal({"Bitte eröffnen Sie zuerst einen Markupvorgang."}, Modal(AddressOf Palettes.cmdDraw.PerformClick, OK))
     Main.cmdCreateMarkup.PerformClick()
     XMLDoc.CurrentXMLDoc.GraphDoc.MarkedElement = XMLDoc.CurrentXMLDoc.GraphDoc.GraphObjects(0)
+    Dim changed = 0
+    AddHandler CType(Palettes.tabPalets.SelectedTab.Controls(0), ucPalette).SelectedSymbolChanged, Sub() changed += 1
     Symbols.Rows(1).Selected = True
+    Assert.True(changed > 0)
     Palettes.cmdDraw.PerformClick()
     Dim placed = XMLDoc.CurrentXMLDoc.GraphDoc.GraphObjects.Last
     Assert.Equal("Tisch", placed.BlockName)
@@ -43,6 +48,14 @@ Public Class PaletteTests
     Dim row = Rows("T_MARKUP_LAYER").Single
     Assert.True(row!IS_NEW)
     Assert.Equal(placed.Name, CType(DBLayer.DeSerializeChangeData(row!DATA), MarkupNewItem).GraphObject.Name)
+
+    For Each folder In IO.Directory.GetDirectories(IO.Path.Combine(Dir, "Symbole"))
+      IO.Directory.Delete(folder, True)
+    Next
+    Palettes.cmdRefresh.PerformClick()
+    WaitFor(Function() Tabs.Length = 0)
+    Palettes.cmdDraw.PerformClick()
+    Assert.Same(placed, XMLDoc.CurrentXMLDoc.GraphDoc.GraphObjects.Last)
   End Sub
 
   <Fact>

@@ -84,8 +84,9 @@ Public Class MarkupProvider
             m_PManager.PublishInformation("Eigenschaftenfärbung", "Markup", Nothing, Nothing)
         Catch ex As Exception
 
-            ' On failure only the data source connection is closed, if one was given. The
-            ' exception is neither logged nor rethrown.
+            ' On failure the exception is logged and the data source connection is closed, if one
+            ' was given. The exception is not rethrown.
+            m_Log.Error("Fehler bei der Eigenschaftenfärbung.", ex)
             If m_ds IsNot Nothing Then
                 m_ds.CloseConnection()
             End If
