@@ -57,7 +57,7 @@ Public Class MarkupPaletts
 
     End Sub
 
-    Private Sub MarkupMain_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
+    Private Sub MarkupPaletts_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
 
         LoadBerechtigung()
         XMLDocChanged(XMLDoc.CurrentXMLDoc)
@@ -83,16 +83,16 @@ Public Class MarkupPaletts
             tabPalets.TabPages.Clear()
             m_Tabs.Clear()
 
-            For Each PalletName As String In Markup.Core.Markup.Instance.Paletts.Paletts.Keys
+            For Each paletteName As String In Markup.Core.Markup.Instance.Paletts.Paletts.Keys
 
                 ' Only the first tab per palette name is created.
-                If Not m_Tabs.ContainsKey(PalletName) Then
+                If Not m_Tabs.ContainsKey(paletteName) Then
 
                     ' Tab pages are keyed by a fresh Guid rather than the palette name; the key is
                     ' only used to fetch the page just added.
                     Dim key = Guid.NewGuid.ToString
 
-                    tabPalets.TabPages.Add(key, PalletName)
+                    tabPalets.TabPages.Add(key, paletteName)
                     Dim TabPage = tabPalets.TabPages(key)
 
                     Dim ucP As New ucPalette
@@ -100,14 +100,14 @@ Public Class MarkupPaletts
                     TabPage.BackColor = Drawing.Color.White
                     ucP.Dock = DockStyle.Fill
 
-                    m_Tabs.Add(PalletName, ucP)
+                    m_Tabs.Add(paletteName, ucP)
 
                     'Bind SymbolChanged event
                     AddHandler ucP.SelectedSymbolChanged, AddressOf SelectedSymbolChanged
 
 
                     'Fill UC
-                    ucP.PaletteName = PalletName
+                    ucP.PaletteName = paletteName
 
                 End If
             Next

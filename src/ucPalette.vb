@@ -55,7 +55,7 @@ Public Partial Class ucPalette
         Next
     End Sub
 
-    Private Sub lstItems_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgSymbols.SelectionChanged
+    Private Sub dgSymbols_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgSymbols.SelectionChanged
         RaiseEvent SelectedSymbolChanged(Me, EventArgs.Empty)
     End Sub
 End Class
