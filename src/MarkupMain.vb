@@ -58,8 +58,7 @@ Public Class MarkupMain
     ' Applies the drawing filter for the document that is already open at load time.
     XMLDocChanged(XMLDocument.XMLDoc.CurrentXMLDoc)
 
-    Dim Parent = TryCast(Me.ParentForm, FormPlugins)
-    If Parent IsNot Nothing Then
+    If TypeOf Me.ParentForm Is FormPlugins Then
       ' The exit check is registered only when the panel is hosted in a FormPlugins window.
       AddHandler PlugInManager.Instance.RequestApplicationExitEvent, AddressOf OnApplicationExit
     End If
@@ -173,7 +172,7 @@ Public Class MarkupMain
   Private Sub mnuOpenPlan_Click(sender As Object, e As EventArgs) Handles mnuOpenPlan.Click
     ' The tree is a DataGridView whose rows are nodes. Only layer rows open a plan, and a missing
     ' file gets a message instead.
-    Dim r As DataGridViewRow = CType(ucMarkups.TreeView, DataGridView).SelectedRows(0)
+    Dim r As DataGridViewRow = ucMarkups.TreeView.SelectedRows(0)
     If TypeOf (r) Is MarkupLayerNode Then
       Try
         Dim node As MarkupLayerNode = CType(r, MarkupLayerNode)

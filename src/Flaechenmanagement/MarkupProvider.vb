@@ -78,8 +78,6 @@ Public Class MarkupProvider
     ''' <param name="AllowRead">Zugriffsbeschränkung</param>
     Friend Sub PublishAllInternal(ByVal VersionID As Integer, ByVal AllowRead As Boolean, Optional ByVal ClearPrevData As Boolean = True, Optional ByVal GesId As String = "")
 
-        Static d As DataTable = Nothing
-
         Try
             m_PManager.PublishInformation("Eigenschaftenfärbung", "Markup", Nothing, Nothing)
         Catch ex As Exception
